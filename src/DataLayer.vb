@@ -52,6 +52,7 @@ Public Class DataLayer
     Friend WithEvents SqlInsertCommand3 As System.Data.SqlClient.SqlCommand
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Dim configurationAppSettings As System.Configuration.AppSettingsReader = New System.Configuration.AppSettingsReader
         Me.conn = New System.Data.SqlClient.SqlConnection
         Me.daIssues = New System.Data.SqlClient.SqlDataAdapter
         Me.SqlDeleteCommand3 = New System.Data.SqlClient.SqlCommand
@@ -70,8 +71,7 @@ Public Class DataLayer
         '
         'conn
         '
-        Me.conn.ConnectionString = "workstation id=""devbox.example"";packet size=4096;integrated security=SSPI;data source" & _
-        "=""devbox.example"";persist security info=False;initial catalog=IssueVision"
+        Me.conn.ConnectionString = CType(configurationAppSettings.GetValue("conn.ConnectionString", GetType(System.String)), String)
         '
         'daIssues
         '
