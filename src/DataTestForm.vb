@@ -24,14 +24,14 @@ Public Class DataTestForm
         Cursor = Cursors.WaitCursor
         ' GetChanges returns Nothing when there are no edits.
         oUpdateResultDS = oDataLayer.UpdateIssueData(Me.IssueData.GetChanges())
+        ' UpdateIssueData saved a copy: reload so IssueData holds what the database now holds, every
+        ' row Unchanged, and the Find below returns the database's current copy of a conflicting row.
+        oDataLayer.GetIssueData(Me.IssueData)
         Cursor = Cursors.Default
 
         ' A returned dataset with changes is treated as the rows that hit a conflict; only the
         ' first one goes to the dialog.
         If Not oUpdateResultDS Is Nothing AndAlso oUpdateResultDS.HasChanges() Then
-            ' Reload first so the Find below returns the database's current copy of the
-            ' conflicting row.
-            oDataLayer.GetIssueData(Me.IssueData)
             Dim oRowWithConflict As Issues_IssueHistory.IssuesRow = oUpdateResultDS.Issues(0)
             Dim oServerVersionOfRow As Issues_IssueHistory.IssuesRow
 
@@ -47,6 +47,7 @@ Public Class DataTestForm
 
             If IssueData.HasChanges(DataRowState.Modified) Then
                 oDataLayer.UpdateIssueData(IssueData.GetChanges())
+                oDataLayer.GetIssueData(Me.IssueData)
             End If
         End If
     End Sub
