@@ -1,5 +1,3 @@
-Imports DataTest
-
 ' The rules of ConflictItem and ResolveConflictForm, settled through the dialog's own buttons.
 Public Class ConflictTests
 

@@ -1,5 +1,3 @@
-Imports DataTest
-
 ' The jobs through DataLayer against the SQL Server stand-in, on the form's typed DataSet.
 Public Class DataLayerTests
 

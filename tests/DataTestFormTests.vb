@@ -1,5 +1,3 @@
-Imports DataTest
-
 ' The form as a user drives it against the stand-in: edits through the grid's DataSource, clicks
 ' Sync, and answers a conflict dialog with its own buttons.
 Public Class DataTestFormTests
