@@ -327,8 +327,16 @@ Public Class DataLayer
         If e.Status = UpdateStatus.ErrorsOccurred Then
 
             ' ItemArray holds the row's current values, so the conflict set shows what the
-            ' caller tried to save.
-            m_conflictData.Issues.Rows.Add(e.Row.ItemArray)
+            ' caller tried to save. A deleted row has none: its original values stand in.
+            If e.Row.RowState = DataRowState.Deleted Then
+                m_conflictData.Issues.ImportRow(e.Row)
+                With m_conflictData.Issues.Rows(m_conflictData.Issues.Rows.Count - 1)
+                    .RejectChanges()
+                    .SetAdded()
+                End With
+            Else
+                m_conflictData.Issues.Rows.Add(e.Row.ItemArray)
+            End If
             ' Continue makes the adapter go on with the remaining rows instead of throwing for
             ' this one.
             e.Status = UpdateStatus.Continue

@@ -57,6 +57,25 @@ Public Class DataLayerTests
     End Sub
 
     <Fact>
+    Public Sub ADeleteOfAnIssueThatAnotherUserSavedComesBackAsAConflictAndTheRestIsSaved()
+        Dim deleted As Integer = AddIssue("Deleted here")
+        Dim edited As Integer = AddIssue("Edited here")
+        Dim oData As Issues_IssueHistory = Loaded()
+        Dim oOtherUser As Issues_IssueHistory = Loaded()
+        Find(oOtherUser, deleted)("Title") = "Kept there"
+        Assert.False(New DataLayer().UpdateIssueData(oOtherUser.GetChanges()).HasChanges())
+
+        Find(oData, deleted).Delete()
+        Find(oData, edited)("Title") = "Saved beside the delete"
+        Dim oConflicts As Issues_IssueHistory = New DataLayer().UpdateIssueData(oData.GetChanges())
+        Assert.Equal(1, oConflicts.Issues.Rows.Count)
+        Assert.Equal(deleted, oConflicts.Issues(0).IssueID)
+        Assert.Equal("Deleted here", oConflicts.Issues(0).Title)
+        Assert.Equal("Kept there", Find(Loaded(), deleted).Title)
+        Assert.Equal("Saved beside the delete", Find(Loaded(), edited).Title)
+    End Sub
+
+    <Fact>
     Public Sub ASyncWithNothingEditedSavesNothing()
         Dim id As Integer = AddIssue("Untouched")
         Dim oData As Issues_IssueHistory = Loaded()
