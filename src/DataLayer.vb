@@ -296,6 +296,7 @@ Public Class DataLayer
             daIssues.Fill(data)
         Catch ex As Exception
             Dim msg As String = ex.Message
+            MessageBox.Show(msg)
         End Try
     End Sub
 
@@ -305,9 +306,11 @@ Public Class DataLayer
         ' RowUpdated handler writes into it, so it must exist before Update runs.
         m_conflictData = New Issues
 
+        ' GetChanges gives Nothing when there is nothing to save.
         Try
-            daIssues.Update(changes, "Issues")
+            If Not changes Is Nothing Then daIssues.Update(changes, "Issues")
         Catch ex As Exception
+            Throw
         End Try
 
         Return m_conflictData

@@ -76,6 +76,27 @@ Public Class DataLayerTests
     End Sub
 
     <Fact>
+    Public Sub AFailedLoadIsShownAndAFailedSaveThrows()
+        Dim oDataLayer As New DataLayer
+        Assert.Throws(Of InvalidOperationException)(Sub() oDataLayer.UpdateIssueData(New DataSet))
+        oDataLayer.conn.ConnectionString = New SqlClient.SqlConnectionStringBuilder(oDataLayer.conn.ConnectionString) With {.DataSource = "127.0.0.1,1", .ConnectTimeout = 2}.ConnectionString
+        Dim shown As Boolean = False
+        Using oTimer As New Timer
+            oTimer.Interval = 50
+            AddHandler oTimer.Tick, Sub()
+                                        For Each oOpen As Form In Application.OpenForms
+                                            shown = True
+                                            oOpen.Close()
+                                            Exit For
+                                        Next
+                                    End Sub
+            oTimer.Start()
+            oDataLayer.GetIssueData(New Issues_IssueHistory)
+        End Using
+        Assert.True(shown)
+    End Sub
+
+    <Fact>
     Public Sub ASyncWithNothingEditedSavesNothing()
         Dim id As Integer = AddIssue("Untouched")
         Dim oData As Issues_IssueHistory = Loaded()
