@@ -46,7 +46,9 @@ Public Class DataTestForm
             oConflictForm.ShowDialog()
 
             If IssueData.HasChanges(DataRowState.Modified) Then
-                oDataLayer.UpdateIssueData(IssueData.GetChanges())
+                If oDataLayer.UpdateIssueData(IssueData.GetChanges()).HasChanges() Then
+                    MessageBox.Show("Your version of this issue could not be saved to the database.")
+                End If
                 oDataLayer.GetIssueData(Me.IssueData)
             End If
         End If
