@@ -306,12 +306,8 @@ Public Class DataLayer
         ' RowUpdated handler writes into it, so it must exist before Update runs.
         m_conflictData = New Issues
 
-        ' GetChanges gives Nothing when there is nothing to save.
-        Try
-            If Not changes Is Nothing Then daIssues.Update(changes, "Issues")
-        Catch ex As Exception
-            Throw
-        End Try
+        ' GetChanges gives Nothing when there is nothing to save. Other failures reach the caller.
+        If Not changes Is Nothing Then daIssues.Update(changes, "Issues")
 
         Return m_conflictData
 
