@@ -17,6 +17,12 @@ Public Class DataLayerTests
         Return oData
     End Function
 
+    Friend Shared Sub SaveAsAnotherUser(ByVal id As Integer, ByVal title As String)
+        Dim oData As Issues_IssueHistory = Loaded()
+        Find(oData, id)("Title") = title
+        Assert.False(New DataLayer().UpdateIssueData(oData.GetChanges()).HasChanges())
+    End Sub
+
     Friend Shared Function Find(ByVal data As Issues_IssueHistory, ByVal id As Integer) As Issues_IssueHistory.IssuesRow
         Return CType(data.Issues.Rows.Find(id), Issues_IssueHistory.IssuesRow)
     End Function
@@ -43,10 +49,8 @@ Public Class DataLayerTests
     <Fact>
     Public Sub AnEditOfAnIssueThatAnotherUserSavedComesBackAsAConflict()
         Dim id As Integer = AddIssue("Contested")
-        Dim oFirstUser As Issues_IssueHistory = Loaded()
         Dim oSecondUser As Issues_IssueHistory = Loaded()
-        Find(oFirstUser, id)("Title") = "First user's title"
-        Assert.False(New DataLayer().UpdateIssueData(oFirstUser.GetChanges()).HasChanges())
+        SaveAsAnotherUser(id, "First user's title")
 
         Find(oSecondUser, id)("Title") = "Second user's title"
         Dim oConflicts As Issues_IssueHistory = New DataLayer().UpdateIssueData(oSecondUser.GetChanges())
@@ -61,9 +65,7 @@ Public Class DataLayerTests
         Dim deleted As Integer = AddIssue("Deleted here")
         Dim edited As Integer = AddIssue("Edited here")
         Dim oData As Issues_IssueHistory = Loaded()
-        Dim oOtherUser As Issues_IssueHistory = Loaded()
-        Find(oOtherUser, deleted)("Title") = "Kept there"
-        Assert.False(New DataLayer().UpdateIssueData(oOtherUser.GetChanges()).HasChanges())
+        SaveAsAnotherUser(deleted, "Kept there")
 
         Find(oData, deleted).Delete()
         Find(oData, edited)("Title") = "Saved beside the delete"

@@ -29,12 +29,6 @@ Public Class DataTestFormTests
         Return shown
     End Function
 
-    Private Shared Sub SaveAsAnotherUser(ByVal id As Integer, ByVal title As String)
-        Dim oData As Issues_IssueHistory = DataLayerTests.Loaded()
-        DataLayerTests.Find(oData, id)("Title") = title
-        Assert.False(New DataLayer().UpdateIssueData(oData.GetChanges()).HasChanges())
-    End Sub
-
     <Fact>
     Public Sub TwoEditsSyncedOneAfterTheOtherAreSavedWithoutADialog()
         Dim first As Integer = DataLayerTests.AddIssue("Form A")
@@ -56,7 +50,7 @@ Public Class DataTestFormTests
         Dim id As Integer = DataLayerTests.AddIssue("Form conflict mine")
         Using oForm As New DataTestForm
             oForm.Show()
-            SaveAsAnotherUser(id, "Other user's title")
+            DataLayerTests.SaveAsAnotherUser(id, "Other user's title")
             Edit(oForm, id, "My title")
             Assert.Equal(New String() {"My title", "Other user's title"}, Sync(oForm, True))
             Assert.Equal("My title", DataLayerTests.Find(DataLayerTests.Loaded(), id).Title)
@@ -69,7 +63,7 @@ Public Class DataTestFormTests
         Dim id As Integer = DataLayerTests.AddIssue("Form conflict theirs")
         Using oForm As New DataTestForm
             oForm.Show()
-            SaveAsAnotherUser(id, "Other user's title")
+            DataLayerTests.SaveAsAnotherUser(id, "Other user's title")
             Edit(oForm, id, "My title")
             Assert.Equal(New String() {"My title", "Other user's title"}, Sync(oForm, False))
             Assert.Null(Sync(oForm, False))
