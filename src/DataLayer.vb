@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On 
 
 Imports System.Data.SqlClient
-Imports Issues = DataTest.Issues_IssueHistory
 
 Public Class DataLayer
     Inherits System.ComponentModel.Component
@@ -291,7 +290,7 @@ Public Class DataLayer
 
 #Region " Methods that use the adapter "
 
-    Public Sub GetIssueData(ByRef data As Issues)
+    Public Sub GetIssueData(ByRef data As Issues_IssueHistory)
         Try
             daIssues.Fill(data)
         Catch ex As Exception
@@ -300,11 +299,11 @@ Public Class DataLayer
         End Try
     End Sub
 
-    Public Function UpdateIssueData(ByVal changes As DataSet) As Issues
+    Public Function UpdateIssueData(ByVal changes As DataSet) As Issues_IssueHistory
 
         ' A fresh set per call keeps conflicts from carrying over between saves. The
         ' RowUpdated handler writes into it, so it must exist before Update runs.
-        m_conflictData = New Issues
+        m_conflictData = New Issues_IssueHistory
 
         ' GetChanges gives Nothing when there is nothing to save. Other failures reach the caller.
         If Not changes Is Nothing Then daIssues.Update(changes, "Issues")
