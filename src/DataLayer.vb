@@ -294,8 +294,7 @@ Public Class DataLayer
         Try
             daIssues.Fill(data)
         Catch ex As Exception
-            Dim msg As String = ex.Message
-            MessageBox.Show(msg)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
