@@ -1,4 +1,5 @@
-' The jobs through DataLayer against the SQL Server stand-in, on the form's typed DataSet.
+' Loading, saving and conflicts through DataLayer against the SQL Server stand-in, on the form's
+' typed DataSet.
 Public Class DataLayerTests
 
     ' Saves a new issue through DataLayer's INSERT and returns the ID that the database gave it.
